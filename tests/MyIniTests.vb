@@ -1,22 +1,7 @@
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 Public Class MyIniTests
-    Implements IDisposable
-
-    Private ReadOnly Folder As String = System.IO.Path.Combine(System.IO.Path.GetTempPath(), System.IO.Path.GetRandomFileName())
-
-    Public Sub New()
-        System.IO.Directory.CreateDirectory(Folder)
-        modMain.iniFilePath = Folder + "\" + "LSWawiFix.ini"
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        System.IO.Directory.Delete(Folder, True)
-    End Sub
-
-    Private Sub WriteIni(ParamArray Lines As String())
-        System.IO.File.WriteAllLines(System.IO.Path.Combine(Folder, "LSWawiFix.ini"), Lines)
-    End Sub
+    Inherits TempIniTest
 
     <Fact>
     Public Sub PathIsSavedReadBackAndOverwrittenBesideOtherKeys()
