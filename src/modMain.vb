@@ -275,7 +275,10 @@ Module modMain
                     End Using
 
                 Case HKEY_ROOTS.VB_AND_VBA_PROGRAM_SETTINGS
-
+                    Debug.Print("Wechsle zu [VB and VBA Program Settings]")
+                    Using test As RegistryKey = Registry.CurrentUser.OpenSubKey("Software\VB and VBA Program Settings\" & Path, RegistryKeyPermissionCheck.ReadSubTree)
+                        BufferString = test.GetValue(Name, "").ToString
+                    End Using
             End Select
             Debug.Print("Lese von [" & Path & "] Wert: [" & Name & "] Gelesener Inhalt: [" & BufferString & "]")
             Return BufferString
