@@ -159,6 +159,7 @@ Module modMain
             Dim skey As RegistryKey = subkey.OpenSubKey(Path)
 
             If skey IsNot Nothing Then
+                skey.Dispose()
                 Debug.Print(Path & " Existiert")
                 Return True
             Else
@@ -178,6 +179,7 @@ Module modMain
                 Dim x32skey As RegistryKey = x32subkey.OpenSubKey(Path)
 
                 If x32skey IsNot Nothing Then
+                    x32skey.Dispose()
                     Debug.Print(Path & " Existiert")
                     Return True
                 End If
@@ -185,6 +187,7 @@ Module modMain
                 Dim x64skey As RegistryKey = x64subkey.OpenSubKey(Path)
 
                 If x64skey IsNot Nothing Then
+                    x64skey.Dispose()
                     Debug.Print(Path & " Existiert")
                     Return True
                 Else
@@ -222,12 +225,12 @@ Module modMain
     Public Function MakeRegistryKey(ByVal Root As HKEY_ROOTS, ByVal Path As String) As Boolean
         Try
             Select Case Root
-                Case HKEY_ROOTS.HKEY_CLASSES_ROOT : Registry.ClassesRoot.CreateSubKey(Path)
-                Case HKEY_ROOTS.HKEY_CURRENT_USER : Registry.CurrentUser.CreateSubKey(Path)
-                Case HKEY_ROOTS.HKEY_LOCAL_MACHINE : Registry.LocalMachine.CreateSubKey(Path)
-                Case HKEY_ROOTS.HKEY_USERS : Registry.Users.CreateSubKey(Path)
-                Case HKEY_ROOTS.HKEY_CURRENT_CONFIG : Registry.CurrentConfig.CreateSubKey(Path)
-                Case HKEY_ROOTS.VB_AND_VBA_PROGRAM_SETTINGS : Registry.CurrentUser.CreateSubKey("Software\VB and VBA Program Settings\" & Path)
+                Case HKEY_ROOTS.HKEY_CLASSES_ROOT : Registry.ClassesRoot.CreateSubKey(Path)?.Dispose()
+                Case HKEY_ROOTS.HKEY_CURRENT_USER : Registry.CurrentUser.CreateSubKey(Path)?.Dispose()
+                Case HKEY_ROOTS.HKEY_LOCAL_MACHINE : Registry.LocalMachine.CreateSubKey(Path)?.Dispose()
+                Case HKEY_ROOTS.HKEY_USERS : Registry.Users.CreateSubKey(Path)?.Dispose()
+                Case HKEY_ROOTS.HKEY_CURRENT_CONFIG : Registry.CurrentConfig.CreateSubKey(Path)?.Dispose()
+                Case HKEY_ROOTS.VB_AND_VBA_PROGRAM_SETTINGS : Registry.CurrentUser.CreateSubKey("Software\VB and VBA Program Settings\" & Path)?.Dispose()
             End Select
             Return True
         Catch ex As Exception
