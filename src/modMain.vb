@@ -106,7 +106,6 @@ Module modMain
         Pfad.Replace("\\", "\")
 
         Dim processStart As ProcessStartInfo
-        Dim canceled As Boolean = False
 
         Try
             processStart = New ProcessStartInfo(Pfad)
@@ -311,8 +310,7 @@ Module modMain
     Public Function easyVersion(VersionNr As String)
         Dim NummerValue As Long = 0
         Dim dotValue As Long = 0
-        Dim iCount As Integer = 0
-        iCount = 4
+        Dim iCount As Integer = 4
         For Each NummerX As String In VersionNr.Split("."c)
             dotValue = CLng(10000 ^ iCount)
             If IsNumeric(NummerX) = True Then
