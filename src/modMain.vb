@@ -154,8 +154,8 @@ Module modMain
     ''' WOW6432Node here.
     ''' </summary>
     Public Function CheckRegistryPath(ByVal Path As String) As Boolean
-        Using subkey As RegistryKey = RegistryKey.OpenBaseKey(RegistryHive.LocalMachine, RegistryView.Registry64)
-            Dim skey As RegistryKey = subkey.OpenSubKey(Path)
+        Using baseKey As RegistryKey = RegistryKey.OpenBaseKey(RegistryHive.LocalMachine, RegistryView.Registry64)
+            Dim skey As RegistryKey = baseKey.OpenSubKey(Path)
 
             If skey IsNot Nothing Then
                 skey.Dispose()
@@ -173,9 +173,9 @@ Module modMain
     ''' is checked first.
     ''' </summary>
     Public Function CheckRegistryPath32(ByVal Path As String) As Boolean
-        Using x32subkey As RegistryKey = RegistryKey.OpenBaseKey(RegistryHive.LocalMachine, RegistryView.Registry32)
-            Using x64subkey As RegistryKey = RegistryKey.OpenBaseKey(RegistryHive.LocalMachine, RegistryView.Registry64)
-                Dim x32skey As RegistryKey = x32subkey.OpenSubKey(Path)
+        Using x32BaseKey As RegistryKey = RegistryKey.OpenBaseKey(RegistryHive.LocalMachine, RegistryView.Registry32)
+            Using x64BaseKey As RegistryKey = RegistryKey.OpenBaseKey(RegistryHive.LocalMachine, RegistryView.Registry64)
+                Dim x32skey As RegistryKey = x32BaseKey.OpenSubKey(Path)
 
                 If x32skey IsNot Nothing Then
                     x32skey.Dispose()
@@ -183,7 +183,7 @@ Module modMain
                     Return True
                 End If
 
-                Dim x64skey As RegistryKey = x64subkey.OpenSubKey(Path)
+                Dim x64skey As RegistryKey = x64BaseKey.OpenSubKey(Path)
 
                 If x64skey IsNot Nothing Then
                     x64skey.Dispose()
@@ -248,38 +248,38 @@ Module modMain
             Select Case Root
                 Case HKEY_ROOTS.HKEY_CLASSES_ROOT
                     Debug.Print("Wechsle zu [ClassesRoot]")
-                    Using test As RegistryKey = Registry.ClassesRoot.OpenSubKey(Path, RegistryKeyPermissionCheck.ReadSubTree)
-                        BufferString = test.GetValue(Name, "").ToString
+                    Using key As RegistryKey = Registry.ClassesRoot.OpenSubKey(Path, RegistryKeyPermissionCheck.ReadSubTree)
+                        BufferString = key.GetValue(Name, "").ToString
                     End Using
 
                 Case HKEY_ROOTS.HKEY_CURRENT_USER
                     Debug.Print("Wechsle zu [CurrentUser]")
-                    Using test As RegistryKey = Registry.CurrentUser.OpenSubKey(Path, RegistryKeyPermissionCheck.ReadSubTree)
-                        BufferString = test.GetValue(Name, "").ToString
+                    Using key As RegistryKey = Registry.CurrentUser.OpenSubKey(Path, RegistryKeyPermissionCheck.ReadSubTree)
+                        BufferString = key.GetValue(Name, "").ToString
                     End Using
 
                 Case HKEY_ROOTS.HKEY_LOCAL_MACHINE
                     Debug.Print("Wechsle zu [LocalMachine]")
-                    Using test As RegistryKey = Registry.LocalMachine.OpenSubKey(Path)
-                        BufferString = test.GetValue(Name, "").ToString
+                    Using key As RegistryKey = Registry.LocalMachine.OpenSubKey(Path)
+                        BufferString = key.GetValue(Name, "").ToString
                     End Using
 
                 Case HKEY_ROOTS.HKEY_USERS
                     Debug.Print("Wechsle zu [Users]")
-                    Using test As RegistryKey = Registry.Users.OpenSubKey(Path)
-                        BufferString = test.GetValue(Name, "").ToString
+                    Using key As RegistryKey = Registry.Users.OpenSubKey(Path)
+                        BufferString = key.GetValue(Name, "").ToString
                     End Using
 
                 Case HKEY_ROOTS.HKEY_CURRENT_CONFIG
                     Debug.Print("Wechsle zu [CurrentConfig]")
-                    Using test As RegistryKey = Registry.CurrentConfig.OpenSubKey(Path, RegistryKeyPermissionCheck.ReadSubTree)
-                        BufferString = test.GetValue(Name, "").ToString
+                    Using key As RegistryKey = Registry.CurrentConfig.OpenSubKey(Path, RegistryKeyPermissionCheck.ReadSubTree)
+                        BufferString = key.GetValue(Name, "").ToString
                     End Using
 
                 Case HKEY_ROOTS.VB_AND_VBA_PROGRAM_SETTINGS
                     Debug.Print("Wechsle zu [VB and VBA Program Settings]")
-                    Using test As RegistryKey = Registry.CurrentUser.OpenSubKey("Software\VB and VBA Program Settings\" & Path, RegistryKeyPermissionCheck.ReadSubTree)
-                        BufferString = test.GetValue(Name, "").ToString
+                    Using key As RegistryKey = Registry.CurrentUser.OpenSubKey("Software\VB and VBA Program Settings\" & Path, RegistryKeyPermissionCheck.ReadSubTree)
+                        BufferString = key.GetValue(Name, "").ToString
                     End Using
             End Select
             Debug.Print("Lese von [" & Path & "] Wert: [" & Name & "] Gelesener Inhalt: [" & BufferString & "]")
